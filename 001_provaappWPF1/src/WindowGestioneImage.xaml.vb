@@ -1,3 +1,0 @@
-' Empty code-behind for the window with the picture buttons and labels.
-Public Class WindowGestioneImmagine
-End Class
