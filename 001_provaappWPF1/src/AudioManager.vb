@@ -1,7 +1,7 @@
 ' Plays audio files with NAudio on two channels held by the shared Instance: a background channel
 ' that loops and an effect channel that plays once. Each Play method first calls its own Stop
 ' method, so starting a sound ends whatever that channel was playing. The volume setters only act
-' on a channel that has already been started.
+' on a channel that has been started and not stopped.
 Imports NAudio.Wave
 Public Class AudioManager
     ' Singleton
@@ -32,6 +32,8 @@ Public Class AudioManager
 
     Public Sub StopBackgroundMusic()
         backgroundWaveOut?.Stop()
+        backgroundWaveOut?.Dispose()
+        backgroundWaveOut = Nothing
         backgroundLoopStream?.Dispose()
         backgroundReader?.Dispose()
     End Sub
@@ -49,13 +51,15 @@ Public Class AudioManager
 
     Public Sub StopEffectSound()
         effectWaveOut?.Stop()
+        effectWaveOut?.Dispose()
+        effectWaveOut = Nothing
         effectLoopStream?.Dispose()
         effectReader?.Dispose()
     End Sub
 
     ' Controllo volume
     Public Sub SetBackgroundVolume(volume As Double)
-        ' Before the first PlayBackgroundMusic call there is no player, so this does nothing.
+        ' With no music started, or after StopBackgroundMusic, there is no player: this does nothing.
         If backgroundWaveOut IsNot Nothing Then
             backgroundWaveOut.Volume = CSng(volume)
         End If
