@@ -76,11 +76,7 @@ Public Class WindowImpostazioni
         ' The slider snaps to whole steps, so 35 saves "0.35".
         Dim VolumeMusica As Double = VolumeMusicaFader.Value / 100
 
-        Dim manager As AudioManager
-
-        manager = AudioManager.Instance
-
-        manager.SetBackgroundVolume(VolumeMusica)
+        _audioManager.SetBackgroundVolume(VolumeMusica)
 
         ConfigManager.SaveSetting("MusicVolume", CStr(VolumeMusica))
 
@@ -91,11 +87,7 @@ Public Class WindowImpostazioni
 
         Dim VolumeSoundFx As Double = VolumeSoundFxFader.Value / 100
 
-        Dim manager As AudioManager
-
-        manager = AudioManager.Instance
-
-        manager.SetEffectVolume(CSng(VolumeSoundFx))
+        _audioManager.SetEffectVolume(CSng(VolumeSoundFx))
 
         ConfigManager.SaveSetting("SoundFxVolume", CStr(VolumeSoundFx))
 
@@ -113,7 +105,7 @@ Public Class WindowImpostazioni
         Me.Close()
     End Sub
 
-    Private Sub WindowGestioneImmagine_PreviewKeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.PreviewKeyDown
+    Private Sub WindowImpostazioni_PreviewKeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.PreviewKeyDown
         If e.Key = Key.Escape Then
             Me.Close()
 
