@@ -1,6 +1,5 @@
 ' Code-behind for the main window: opens the settings and image windows, shows their hints on
 ' hover and starts the background music at start when it was left on.
-Imports NAudio.Wave
 Public Class MainWindow
     Private Sub MainWindow_Loaded(sender As Object, e As RoutedEventArgs)
         InfoImpostazioni.Visibility = Visibility.Hidden

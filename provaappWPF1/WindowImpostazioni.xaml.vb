@@ -1,7 +1,4 @@
 Imports System.Windows.Controls.Primitives
-Imports System.Windows.Controls.Slider
-Imports System.Windows.Media.Animation
-Imports NAudio.Wave
 
 Public Class WindowImpostazioni
 
